@@ -82,9 +82,9 @@ Public Class DeleteTests
 
     <Fact>
     Public Sub AnswerNoLeavesTheInstallAlone()
-        Installed(0)
+        Dim run As RegistryKey = Installed(0)
         Assert.Equal({"PC Bridge Uninstaller:Yes,No"}, Delete("No"))
-        Assert.Equal(folder.Replace("/", "\") & "\PCBgui.exe", Registry.CurrentUser.OpenSubKey(RunKey).GetValue("PCBridgeGUI"))
+        Assert.Equal(folder.Replace("/", "\") & "\PCBgui.exe", run.GetValue("PCBridgeGUI"))
         Assert.True(File.Exists(Path.Combine(folder, "tvnserver.exe")))
         Assert.Equal("PCBridge running" & vbLf, File.ReadAllText(Path.Combine(state, "services")))
     End Sub

@@ -38,9 +38,9 @@ Namespace System.Management
         Private instances As New List(Of ManagementObject)
 
         Friend Sub New(ByVal className As String)
-            Dim file As String = Path.Combine(If(Environment.GetEnvironmentVariable("STUBS_STATE"), ""), "wmi.txt")
-            If Environment.GetEnvironmentVariable("STUBS_STATE") Is Nothing OrElse Not IO.File.Exists(file) Then Return
-            For Each line As String In IO.File.ReadAllLines(file)
+            Dim state As String = Environment.GetEnvironmentVariable("STUBS_STATE")
+            If state Is Nothing OrElse Not IO.File.Exists(Path.Combine(state, "wmi.txt")) Then Return
+            For Each line As String In IO.File.ReadAllLines(Path.Combine(state, "wmi.txt"))
                 Dim fields() As String = line.Split("|"c)
                 If fields(0).Equals(className, StringComparison.OrdinalIgnoreCase) Then instances.Add(New ManagementObject(fields))
             Next
