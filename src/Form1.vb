@@ -60,9 +60,9 @@ Public Class Form1
                 Dim objs As ManagementObjectCollection = s.Get()
 
                 ' Only the last processor's ProcessorId survives the loop. If no processor is
-                ' returned, CpuId stays empty.
+                ' returned, or the last one reports no ProcessorId, CpuId stays empty.
                 For Each o As ManagementObject In objs
-                    controllo = o("ProcessorId").ToString()
+                    controllo = Convert.ToString(o("ProcessorId"))
                 Next
                 CpuId = controllo.ToString()
                 If CpuId.EndsWith(",") Then

@@ -115,6 +115,15 @@ Public Class DeleteTests
     End Sub
 
     <Fact>
+    Public Sub ProcessorWithNoIdStillRemovesTheInstall()
+        File.WriteAllText(Path.Combine(state, "wmi.txt"), "Win32_Processor|Name=Virtual CPU" & vbLf)
+        Installed(0)
+        Assert.Equal({"PC Bridge Uninstaller:Yes,No", "PCBridge Uninstaller:OK", "PCBridge Uninstaller:Yes,No"}, Delete("Yes", "OK"))
+        Assert.False(Directory.Exists(folder))
+        Assert.Equal("", form.Label2.Text)
+    End Sub
+
+    <Fact>
     Public Sub NotInstalledShowsTheErrorsAndLeavesTheProcesses()
         Dim boxes = Delete("Yes", "OK", "OK", "OK", "OK")
         Assert.Equal({"PC Bridge Uninstaller:Yes,No", "UninstallerRDP:OK", "UninstallerRDP:OK", "UninstallerRDP:OK", "PCBridge Uninstaller:OK"}, boxes)

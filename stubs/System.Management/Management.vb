@@ -1,7 +1,8 @@
 ' Stand-in for the framework's System.Management (WMI), which Mono does not implement. Only the
 ' members that the program calls. The instances are the lines of wmi.txt in the folder that
 ' STUBS_STATE names, one a line: Class|Property=Value|Property=Value. Class and property names
-' match case-insensitively, as WMI's do.
+' match case-insensitively, as WMI's do; a property that a line leaves out reads as Nothing, as a
+' null value does in WMI.
 Imports System.IO
 
 Namespace System.Management
@@ -63,7 +64,9 @@ Namespace System.Management
 
         Default Public ReadOnly Property Item(ByVal propertyName As String) As Object
             Get
-                Return properties(propertyName)
+                Dim value As Object = Nothing
+                properties.TryGetValue(propertyName, value)
+                Return value
             End Get
         End Property
     End Class
