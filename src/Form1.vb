@@ -171,7 +171,10 @@ Public Class Form1
                     Dim pp() = Process.GetProcessesByName("PCB")
                     Dim count As Integer = 0
                     For Each p3 As Process In pp
-                        p3.Kill()
+                        Try
+                            p3.Kill()
+                        Catch ex As Exception
+                        End Try
                     Next
 
                     Dim pg() = Process.GetProcessesByName("PCBgui")
@@ -191,14 +194,14 @@ Public Class Form1
                     ' deleted.
                     wait(3000)
                     If Not flag_not_found Then
-                        ' An empty dir means no install path was found. Errors from the recursive
-                        ' delete are ignored, so a locked file can leave the folder partly
+                        ' An empty dir means no install path was found. An error from the recursive
+                        ' delete, such as a locked file, is shown; the folder may be left partly
                         ' removed.
                         If dir.Equals("") = False Then
                             Try
                                 IO.Directory.Delete(dir, True)
                             Catch ex As Exception
-
+                                MsgBox(ex.ToString)
                             End Try
 
                         End If
