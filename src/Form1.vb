@@ -64,7 +64,7 @@ Public Class Form1
                 For Each o As ManagementObject In objs
                     controllo = Convert.ToString(o("ProcessorId"))
                 Next
-                CpuId = controllo.ToString()
+                CpuId = controllo
                 If CpuId.EndsWith(",") Then
                     CpuId = CpuId.Substring(0, CpuId.Length - 1)
 
